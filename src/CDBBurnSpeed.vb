@@ -10,6 +10,7 @@ Partial Public Class CDBBurnSpeed
     '=========
 
     Private m_Device As NMSDVDXLib.DeviceX
+    Private m_DeviceLetter As String
     Private m_BurnSpeedLabel As String = "Write Speed"
     Private m_BurnSpeedLabelEnabled As Boolean = True
     Private m_BurnSpeedCheckBoxLabel As String = "Override Speed Detect"
@@ -135,6 +136,18 @@ Partial Public Class CDBBurnSpeed
                 m_Device = Value
                 LoadBurnSpeedCombo()
             End If
+        End Set
+    End Property
+
+    <System.ComponentModel.Browsable(False) _
+    , System.ComponentModel.Description("Set the media device by its drive letter")> _
+    Public Property BurnSpeedDeviceLetter() As String
+        Get
+            Return m_DeviceLetter
+        End Get
+        Set(ByVal value As String)
+            m_DeviceLetter = value
+            BurnSpeedDevice = NMSDVDXLib.DeviceX.Devices.Find(Function(d) d.Letter = value)
         End Set
     End Property
 

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class DeviceAndSpeedSelect
-    Inherits CDBurnerXP.Controls.SpeedSelect
+    Inherits CDBurnerXP.Controls.CDBBurnSpeed
 
     'Control Overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

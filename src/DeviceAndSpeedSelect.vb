@@ -1,7 +1,7 @@
 <System.CLSCompliant(False)> _
 Public Class DeviceAndSpeedSelect
 
-    Inherits CDBurnerXP.Controls.SpeedSelect
+    Inherits CDBurnerXP.Controls.CDBBurnSpeed
 
 #Region "Events"
     Public Event SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
