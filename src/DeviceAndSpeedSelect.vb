@@ -55,6 +55,8 @@ Public Class DeviceAndSpeedSelect
         ' Inserted as column 1 with 100 percent width, so the drive list takes all the width the
         ' speed column leaves.
         tblLayout.ColumnStyles.Insert(1, New ColumnStyle(SizeType.Percent, 100))
+        tblLayout.SetColumn(chkOverride, 3)
+        tblLayout.SetColumn(cboBurnSpeed, 2)
         tblLayout.Controls.Add(m_DriveSelect, 1, 0)
 
         ' The drive is chosen before the speed when tabbing.
