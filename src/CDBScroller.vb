@@ -188,13 +188,15 @@ Public Class CDBScroller
                 s = xtr.ReadElementString(xtr.Name)
                 ' The embedded text marks line breaks with a literal backslash-n sequence.
                 s = s.Replace("\n", Environment.NewLine)
+                ' The current y is the top of the last line drawn, whose height Msize still holds,
+                ' so the licence starts below it.
+                currenty += Msize.Height
                 ' Passing the width makes the measured height cover every wrapped line of the
                 ' licence text.
                 Msize = g.MeasureString(s, lblNames.Font, Me.Width)
                 Biltong.AppendLine(s)
                 g.DrawString(s, lblNames.Font, sng, New RectangleF(0, currenty, Me.Width, Msize.Height))
-                ' Unlike the other lines, the licence advances y after drawing, because its
-                ' rectangle starts at the current y.
+                ' Its rectangle starts at the current y, so y passes its height after drawing.
                 currenty += Msize.Height
                 LastElement = xtr.Name
             End If
