@@ -77,7 +77,7 @@ Partial Public Class CDBBurnSpeed
         Set(ByVal value As Boolean)
             m_BurnSpeedCheckBoxChecked = value
             ' Changing the check state here raises CheckedChanged and reloads the list. Clicking
-            ' the check box does not update the stored value.
+            ' the check box updates the stored value there.
             chkOverride.Checked = m_BurnSpeedCheckBoxChecked
         End Set
     End Property
@@ -290,6 +290,7 @@ Partial Public Class CDBBurnSpeed
     Private Sub chkOverride_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkOverride.CheckedChanged
         ' Toggling the override rebuilds the list from scratch and selects the fastest entry
         ' again.
+        m_BurnSpeedCheckBoxChecked = chkOverride.Checked
         LoadBurnSpeedCombo()
     End Sub
 

@@ -29,8 +29,9 @@ Public Class BurnSpeedTests
         Dim control As CDBBurnSpeed = ShowWith(New DeviceX("D:", MediaKind.CD, 7056, 1764))
         Child(Of ComboBox)(control, "cboBurnSpeed").SelectedIndex = 1
 
-        control.BurnSpeedCheckBoxChecked = True
+        Child(Of CheckBox)(control, "chkOverride").Checked = True
 
+        Assert.True(control.BurnSpeedCheckBoxChecked)
         Dim list As String() = Speeds(control)
         Assert.Equal(21, list.Length)
         Assert.Equal("40x (7,040 KB/s)", list(0))
