@@ -6,9 +6,10 @@ Partial Class CDBLabel
     '-- required by designer 
     Private components As System.ComponentModel.IContainer
 
-    '-- throw away the license at disposal 
+    '-- throw away the license and stop the refresh timer at disposal 
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         If disposing Then
+            tmrRefresh.Dispose()
             If Not (m_Lic Is Nothing) Then
                 m_Lic.Dispose()
                 m_Lic = Nothing

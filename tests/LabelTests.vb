@@ -16,6 +16,11 @@ Public Class LabelTests
             Next
         Next
         Assert.True(gold > 20)
+
+        ' Disposing the label stops its refresh timer.
+        label.OccasionalUpdate = True
+        label.Dispose()
+        Assert.False(label.OccasionalUpdate)
     End Sub
 
 End Class
