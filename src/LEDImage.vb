@@ -202,18 +202,18 @@ Class LEDImage
 
             If val = -1 Then
                 Dim brush As SolidBrush = New SolidBrush(outerColor)
-                ' The two 4 px dots sit a quarter height above and below the middle, shifted up 2
-                ' to centre them. With chy 31 their tops are at y 20 and y 6.
-                gr.FillEllipse(brush, chx \ 2, -2 + chy \ 2 + chy \ 2 \ 2, 4, 4)
-                gr.FillEllipse(brush, chx \ 2, -2 + chy \ 2 - chy \ 2 \ 2, 4, 4)
+                ' The two 4 px dots sit a quarter height above and below the middle, shifted up and
+                ' left 2 to centre them. With chy 31 their tops are at y 20 and y 6.
+                gr.FillEllipse(brush, chx \ 2 - 2, -2 + chy \ 2 + chy \ 2 \ 2, 4, 4)
+                gr.FillEllipse(brush, chx \ 2 - 2, -2 + chy \ 2 - chy \ 2 \ 2, 4, 4)
                 brush.Dispose()
                 gr.Save()
                 Return bm
             ElseIf val = -2 Then
                 Dim brush As SolidBrush = New SolidBrush(outerColor)
                 ' The dot's top is 4 px above the bottom edge, so its 4 px circle touches the
-                ' bottom of the cell.
-                gr.FillEllipse(brush, chx \ 2, chy - 4, 4, 4)
+                ' bottom of the cell and is centred in it.
+                gr.FillEllipse(brush, chx \ 2 - 2, chy - 4, 4, 4)
                 brush.Dispose()
                 gr.Save()
                 Return bm

@@ -14,7 +14,8 @@ Public Class TimerTests
     Private Shared ReadOnly SegmentPoints As Point() = {New Point(7, 2), New Point(3, 5), New Point(12, 5), New Point(7, 10), New Point(3, 15), New Point(12, 15), New Point(7, 18)}
 
     ''' <summary>
-    ''' Reads the four digits of the default 14x20 cells, two before the colon and two after it.
+    ''' Reads the four digits of the default 14x20 cells, two before the colon and two after it. The
+    ''' colon reads as one only when both its dots lie whole inside its 4 px cell.
     ''' </summary>
     Private Shared Function Shown(ByVal timer As CDBTimer) As String
         Dim top As Integer
@@ -31,7 +32,9 @@ Public Class TimerTests
             Next
             text &= Array.IndexOf(Digits, lit)
         Next
-        Return text.Insert(2, ":")
+        Dim colon As Boolean = CInt(bmp.GetPixel(29, top + 5).G) - bmp.GetPixel(29, top + 5).R > 50 _
+            AndAlso CInt(bmp.GetPixel(29, top + 15).G) - bmp.GetPixel(29, top + 15).R > 50
+        Return text.Insert(2, If(colon, ":", " "))
     End Function
 
     <Fact>
