@@ -142,9 +142,9 @@ Public Class CDBText
         Dim MySize As SizeF = GFX.MeasureString(_Texts, _TextsFont)
         GFX.Dispose()
         Dummy.Dispose()
-        ' Convert.ToInt32 rounds to nearest, e.g. 52.6 gives 53. A measured width of 0 makes the
-        ' Bitmap constructor throw.
-        Dim Retimg As New Bitmap(Convert.ToInt32(MySize.Width), Convert.ToInt32(MySize.Height))
+        ' Convert.ToInt32 rounds to nearest, e.g. 52.6 gives 53. An empty text measures 0, so
+        ' each side is at least 1 pixel.
+        Dim Retimg As New Bitmap(Math.Max(1, Convert.ToInt32(MySize.Width)), Math.Max(1, Convert.ToInt32(MySize.Height)))
         Dim GFX2 As Graphics = Graphics.FromImage(Retimg)
         GFX2.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
         GFX2.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias

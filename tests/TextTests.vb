@@ -46,6 +46,9 @@ Public Class TextTests
         Next
         Assert.Equal(-1, seen(2))
         Assert.True(seen(3) > strip.Width - 10)
+
+        strip.Texts = ""
+        Assert.Equal(-1, TextLeft(strip))
     End Sub
 
 End Class
