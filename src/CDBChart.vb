@@ -450,7 +450,10 @@ Public Class MyPies
       Return CType(List(index), MyPie)
     End Get
     Set(ByVal Value As MyPie)
+      RemoveHandler CType(List(index), MyPie).MyPieChanged, AddressOf Pie_Changed
       List(index) = Value
+      AddHandler Value.MyPieChanged, AddressOf Pie_Changed
+      RaiseEvent MypiesChanged()
     End Set
   End Property
 
@@ -460,6 +463,7 @@ Public Class MyPies
     ' detaches it again.
     AddHandler Pie.MyPieChanged, AddressOf Pie_Changed
     Dim index As Integer = List.Add(Pie)
+    RaiseEvent MypiesChanged()
     Return index
   End Function
 
@@ -469,6 +473,7 @@ Public Class MyPies
     Else
       RemoveHandler CType(List(index), MyPie).MyPieChanged, AddressOf Pie_Changed
       List.RemoveAt(index)
+      RaiseEvent MypiesChanged()
     End If
   End Sub
 

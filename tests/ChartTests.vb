@@ -40,10 +40,11 @@ Public Class ChartTests
         AddHandler pies.MypiesChanged, Sub() changes += 1
 
         pies.Remove(1)
-        removed.PieValue = 300
-        Assert.Equal(0, changes)
-        kept.PieValue = 300
         Assert.Equal(1, changes)
+        removed.PieValue = 300
+        Assert.Equal(1, changes)
+        kept.PieValue = 300
+        Assert.Equal(2, changes)
     End Sub
 
 End Class
