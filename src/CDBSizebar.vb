@@ -338,7 +338,7 @@ Public Class CDBSizebar
             Drawing2D.LinearGradientMode.Vertical)
 
             Dim ondiscbrush2 As Drawing2D.LinearGradientBrush = _
-            New Drawing2D.LinearGradientBrush(New RectangleF(0, CSng(MaxYRange * 0.5), 1, MaxYRange), varOnDiscColor, Me.BackColor, _
+            New Drawing2D.LinearGradientBrush(New RectangleF(0, CSng(MaxYRange * 0.6), 1, MaxYRange), varOnDiscColor, Me.BackColor, _
             Drawing2D.LinearGradientMode.Vertical)
 
             Dim ondiscbrush3 As Drawing2D.LinearGradientBrush = _
