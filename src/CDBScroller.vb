@@ -98,6 +98,7 @@ Public Class CDBScroller
         PaintAtY = Me.Height
         ' The image is rebuilt from the current width and heading properties, so set those before
         ' calling this.
+        DrawImages.Dispose()
         DrawImages = LoadCredits()
         tmrScroll.Start()
     End Sub
@@ -201,6 +202,8 @@ Public Class CDBScroller
                 LastElement = xtr.Name
             End If
         End While
+        xtr.Close()
+        M.Close()
         sng.Dispose()
         g.Save()
         g.Dispose()
