@@ -12,6 +12,8 @@ Partial Class CDBText
             If Not (components Is Nothing) Then
                 components.Dispose()
             End If
+            TextImage.Dispose()
+            FGImage.Dispose()
         End If
         MyBase.Dispose(disposing)
     End Sub

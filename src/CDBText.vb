@@ -28,6 +28,7 @@ Public Class CDBText
         Call Me.InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
+        tmrScroll.Interval = _ScrollingSpeed
 
         Me.SetStyle(ControlStyles.UserPaint, True)
         Me.SetStyle(ControlStyles.AllPaintingInWmPaint, True)
@@ -136,6 +137,8 @@ Public Class CDBText
         End Set
     End Property
     Private Function CreateTextImage() As Image
+        ' The image this one replaces is freed first.
+        If TextImage IsNot Nothing Then TextImage.Dispose()
         Dim Dummy As Image = New Bitmap(10, 10)
         Dim GFX As Graphics = Graphics.FromImage(Dummy)
         ' Measures on a throwaway 10x10 bitmap only to learn the size of the real text bitmap.
@@ -158,9 +161,11 @@ Public Class CDBText
             TB.Dispose()
         End If
         GFX2.Save()
+        GFX2.Dispose()
         Return Retimg
     End Function
     Private Function CreateForeGroundImage() As Image
+        If FGImage IsNot Nothing Then FGImage.Dispose()
         Dim Retimg As New Bitmap(Width, Height)
         Dim GFX As Graphics = Graphics.FromImage(Retimg)
         Dim Path As Drawing2D.GraphicsPath
@@ -169,8 +174,8 @@ Public Class CDBText
         Path = CreateRoundedBoxPath(0, 0, 4, Me.DisplayRectangle.Width - 2, Me.DisplayRectangle.Height - 2)
         GFX.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
         ' Covers the top half only. TileFlipXY mirrors it below, so the fill runs base, mid, base.
-        ' At height 16 the rectangle is 7 pixels high.
-        Dim gRect As New Rectangle(0, 0, Me.DisplayRectangle.Width - 2, Me.DisplayRectangle.Height \ 2 - 1)
+        ' At height 16 the rectangle is 7 pixels high, and it is never less than 1.
+        Dim gRect As New Rectangle(0, 0, Me.DisplayRectangle.Width - 2, Math.Max(1, Me.DisplayRectangle.Height \ 2 - 1))
         Dim gBrush As New Drawing2D.LinearGradientBrush(gRect, _FrameBaseColor, _FrameMidColor, Drawing2D.LinearGradientMode.Vertical)
         gBrush.WrapMode = Drawing2D.WrapMode.TileFlipXY
         Dim Border As New Pen(_FrameBorderColor, _FrameBorderWidth)
@@ -179,6 +184,8 @@ Public Class CDBText
         Border.Dispose()
         gBrush.Dispose()
         GFX.Save()
+        GFX.Dispose()
+        Path.Dispose()
         Return Retimg
     End Function
 
@@ -213,9 +220,10 @@ Public Class CDBText
 
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
         e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
-        Dim ClipRect As RectangleF = e.Graphics.ClipBounds
-        ' Narrows the clip by the border width on each side so the text is not drawn over the left
-        ' and right frame edges. A 216 wide clip with border 2 leaves 211 pixels from x = 2.
+        Dim ClipRect As RectangleF = Me.ClientRectangle
+        ' Narrows the control's area by the border width on each side so the text is not drawn over
+        ' the left and right frame edges. A 216 wide control with border 2 leaves 211 pixels from
+        ' x = 2.
         Dim R1 As New Rectangle(CType(ClipRect.X + _FrameBorderWidth, Integer), _
                     CType(ClipRect.Y, Integer), _
                     CType(ClipRect.Width - 2 * _FrameBorderWidth - 1, Integer), _
@@ -224,8 +232,9 @@ Public Class CDBText
         e.Graphics.Clip = MyRegion
         ' Integer division centres the text vertically, e.g. (16 - 13) \ 2 = 1.
         e.Graphics.DrawImage(TextImage, xPos, (FGImage.Height - TextImage.Height) \ 2)
-        ' The full clip is restored before the frame is drawn on top. The frame colours' alpha
+        ' The clip is widened to the whole control before the frame is drawn on top. The frame colours' alpha
         ' decides how much of the text shows through.
+        MyRegion.Dispose()
         MyRegion = New Region(ClipRect)
         e.Graphics.Clip = MyRegion
         e.Graphics.DrawImage(FGImage, 0, 0)
