@@ -16,7 +16,7 @@ Public Class CDBLabel
 
     Private m_StatusText As String = ""
     ''' <summary>
-    ''' Measured once, when the control is built; later Font changes do not re-measure.
+    ''' Measured when the control is built and again on each Font change.
     ''' </summary>
     Private m_TextSize As SizeF = Me.MeasureCurrentFont()
 
@@ -74,6 +74,11 @@ Public Class CDBLabel
         g.Dispose()
         Return sz
     End Function
+
+    Protected Overrides Sub OnFontChanged(ByVal e As System.EventArgs)
+        m_TextSize = Me.MeasureCurrentFont()
+        MyBase.OnFontChanged(e)
+    End Sub
 
     '-- when we paint, we draw the background and text, that's all. 
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
