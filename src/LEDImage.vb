@@ -57,33 +57,33 @@ Class LEDImage
             ' A Nothing string throws here. An empty string gives a zero-width Bitmap, which
             ' throws. Both end in the catch.
             Dim slength As Int32 = number.Length
-            ' Width assumes every character is a full digit, but ':' and '.' advance only 4 px.
-            ' For "12:34" at size 31 the bitmap is 155 px wide, the content ends at 128, and the
-            ' rest stays blank.
-            Dim bm As Image = New Bitmap((slength * characterSizex), characterSizey)
+            ' Every character is a full digit wide, except ':' and '.', which advance only 4 px.
+            ' For "12:34" at size 31 the bitmap is 128 px wide.
+            Dim bm As Image = New Bitmap((slength * characterSizex) - (number.Split(":"c, "."c).Length - 1) * (characterSizex - 4), characterSizey)
             Dim gr As Graphics = Graphics.FromImage(bm)
             Dim i As Int32
             For i = 0 To slength - 1
                 If number.Substring(i, 1) = ":" Then
-                    Dim colon As Image = New Bitmap(4, characterSizey)
-                    colon = CreateLEDDigit(-1, 4, characterSizey)
+                    Dim colon As Image = CreateLEDDigit(-1, 4, characterSizey)
                     gr.DrawImage(colon, startPos, 0)
+                    colon.Dispose()
                     startPos += 4
                 ElseIf number.Substring(i, 1) = "." Then
-                    Dim dot As Image = New Bitmap(4, characterSizey)
-                    dot = CreateLEDDigit(-2, 4, characterSizey)
+                    Dim dot As Image = CreateLEDDigit(-2, 4, characterSizey)
                     gr.DrawImage(dot, startPos, 0)
+                    dot.Dispose()
                     startPos += 4
                 Else
-                    Dim bmp As Image = New Bitmap(characterSizex, characterSizey)
                     ' Any character other than 0-9, ':' or '.' makes Convert.ToInt32 throw. The
                     ' catch below then shows the message and returns a 1x1 bitmap.
-                    bmp = CreateLEDDigit(Convert.ToInt32(number.Substring(i, 1)), characterSizex, characterSizey)
+                    Dim bmp As Image = CreateLEDDigit(Convert.ToInt32(number.Substring(i, 1)), characterSizex, characterSizey)
                     gr.DrawImage(bmp, startPos, 0)
+                    bmp.Dispose()
                     startPos += characterSizex
                 End If
             Next
             gr.Save()
+            gr.Dispose()
             Return bm
         Catch ex As Exception
             MsgBox(ex.Message)
