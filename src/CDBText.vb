@@ -232,8 +232,8 @@ Public Class CDBText
         e.Graphics.Clip = MyRegion
         ' Integer division centres the text vertically, e.g. (16 - 13) \ 2 = 1.
         e.Graphics.DrawImage(TextImage, xPos, (FGImage.Height - TextImage.Height) \ 2)
-        ' The clip is widened to the whole control before the frame is drawn on top. The frame colours' alpha
-        ' decides how much of the text shows through.
+        ' The clip is widened to the whole control before the frame is drawn on top. The frame
+        ' colours' alpha decides how much of the text shows through.
         MyRegion.Dispose()
         MyRegion = New Region(ClipRect)
         e.Graphics.Clip = MyRegion
