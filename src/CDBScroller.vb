@@ -104,7 +104,7 @@ Public Class CDBScroller
     End Sub
 
     Private Function LoadCredits() As Image
-        Dim Biltong As New System.Text.StringBuilder
+        Dim CreditsText As New System.Text.StringBuilder
         Dim LastElement As String = ""
         ' The canvas is fixed at 1300 px high, so all credits must fit within that height.
         Dim newImage As New Bitmap(Me.Width, 1300)
@@ -115,13 +115,13 @@ Public Class CDBScroller
         Dim xtr As New Xml.XmlTextReader(M)
         ' No DTDs or external entities are resolved while reading the embedded list.
         xtr.XmlResolver = Nothing
-        Dim sng As SolidBrush = New SolidBrush(Color.FromArgb(240, Me.ForeColor))
+        Dim TextBrush As SolidBrush = New SolidBrush(Color.FromArgb(240, Me.ForeColor))
         Dim s As String = "CDBurnerXP 4"
         Dim Msize As SizeF = g.MeasureString(s, lblHeader.Font)
-        Biltong.AppendLine(s)
+        CreditsText.AppendLine(s)
         ' Centres the text using integer division. For example, width 336 and a text width of 200
         ' give x = 68.
-        g.DrawString(s, lblHeader.Font, sng, CType((Me.Width - Msize.Width), Long) \ 2, 0)
+        g.DrawString(s, lblHeader.Font, TextBrush, CType((Me.Width - Msize.Width), Long) \ 2, 0)
         currenty = Msize.Height
         While xtr.Read
             If xtr.Name = "cdbxpteam" Then
@@ -131,56 +131,56 @@ Public Class CDBScroller
                     s = Me._CDBXPTeam
                     Msize = g.MeasureString(s, lblSemiHeader.Font)
                     currenty += Msize.Height
-                    Biltong.AppendLine(s)
-                    g.DrawString(s, lblSemiHeader.Font, sng, CType((Me.Width - Msize.Width), Long) \ 2, currenty)
+                    CreditsText.AppendLine(s)
+                    g.DrawString(s, lblSemiHeader.Font, TextBrush, CType((Me.Width - Msize.Width), Long) \ 2, currenty)
                 End If
                 s = xtr.ReadElementString(xtr.Name)
                 Msize = g.MeasureString(s, lblNames.Font)
                 currenty += Msize.Height
-                Biltong.AppendLine(s)
-                g.DrawString(s, lblNames.Font, sng, CType((Me.Width - Msize.Width), Long) \ 2, currenty)
+                CreditsText.AppendLine(s)
+                g.DrawString(s, lblNames.Font, TextBrush, CType((Me.Width - Msize.Width), Long) \ 2, currenty)
                 LastElement = "cdbxpteam"
             ElseIf xtr.Name = "contributors" Then
                 If LastElement <> "contributors" Then
                     s = Me._Contributors
                     Msize = g.MeasureString(s, lblSemiHeader.Font)
                     currenty += Msize.Height
-                    Biltong.AppendLine(s)
-                    g.DrawString(s, lblSemiHeader.Font, sng, CType((Me.Width - Msize.Width), Long) \ 2, currenty)
+                    CreditsText.AppendLine(s)
+                    g.DrawString(s, lblSemiHeader.Font, TextBrush, CType((Me.Width - Msize.Width), Long) \ 2, currenty)
                 End If
                 s = xtr.ReadElementString(xtr.Name)
                 Msize = g.MeasureString(s, lblNames.Font)
                 currenty += Msize.Height
-                Biltong.AppendLine(s)
-                g.DrawString(s, lblNames.Font, sng, CType((Me.Width - Msize.Width), Long) \ 2, currenty)
+                CreditsText.AppendLine(s)
+                g.DrawString(s, lblNames.Font, TextBrush, CType((Me.Width - Msize.Width), Long) \ 2, currenty)
                 LastElement = "contributors"
             ElseIf xtr.Name = "translation" Then
                 If LastElement <> "translation" Then
                     s = Me._Translators
                     Msize = g.MeasureString(s, lblSemiHeader.Font)
                     currenty += Msize.Height
-                    Biltong.AppendLine(s)
-                    g.DrawString(s, lblSemiHeader.Font, sng, CType((Me.Width - Msize.Width), Long) \ 2, currenty)
+                    CreditsText.AppendLine(s)
+                    g.DrawString(s, lblSemiHeader.Font, TextBrush, CType((Me.Width - Msize.Width), Long) \ 2, currenty)
                 End If
                 s = xtr.ReadElementString(xtr.Name)
                 Msize = g.MeasureString(s, lblNames.Font)
                 currenty += Msize.Height
-                Biltong.AppendLine(s)
-                g.DrawString(s, lblNames.Font, sng, CType((Me.Width - Msize.Width), Long) \ 2, currenty)
+                CreditsText.AppendLine(s)
+                g.DrawString(s, lblNames.Font, TextBrush, CType((Me.Width - Msize.Width), Long) \ 2, currenty)
                 LastElement = "translation"
             ElseIf xtr.Name = "specialthanks" Then
                 If LastElement <> "specialthanks" Then
                     s = _SpecialThanks
                     Msize = g.MeasureString(s, lblSemiHeader.Font)
                     currenty += Msize.Height
-                    Biltong.AppendLine(s)
-                    g.DrawString(s, lblSemiHeader.Font, sng, CType((Me.Width - Msize.Width), Long) \ 2, currenty)
+                    CreditsText.AppendLine(s)
+                    g.DrawString(s, lblSemiHeader.Font, TextBrush, CType((Me.Width - Msize.Width), Long) \ 2, currenty)
                 End If
                 s = xtr.ReadElementString(xtr.Name)
                 Msize = g.MeasureString(s, lblNames.Font)
                 currenty += Msize.Height
-                Biltong.AppendLine(s)
-                g.DrawString(s, lblNames.Font, sng, CType((Me.Width - Msize.Width), Long) \ 2, currenty)
+                CreditsText.AppendLine(s)
+                g.DrawString(s, lblNames.Font, TextBrush, CType((Me.Width - Msize.Width), Long) \ 2, currenty)
                 LastElement = "specialthanks"
             ElseIf xtr.Name = "license" Then
                 If LastElement <> xtr.Name Then
@@ -195,8 +195,8 @@ Public Class CDBScroller
                 ' Passing the width makes the measured height cover every wrapped line of the
                 ' licence text.
                 Msize = g.MeasureString(s, lblNames.Font, Me.Width)
-                Biltong.AppendLine(s)
-                g.DrawString(s, lblNames.Font, sng, New RectangleF(0, currenty, Me.Width, Msize.Height))
+                CreditsText.AppendLine(s)
+                g.DrawString(s, lblNames.Font, TextBrush, New RectangleF(0, currenty, Me.Width, Msize.Height))
                 ' Its rectangle starts at the current y, so y passes its height after drawing.
                 currenty += Msize.Height
                 LastElement = xtr.Name
@@ -204,11 +204,11 @@ Public Class CDBScroller
         End While
         xtr.Close()
         M.Close()
-        sng.Dispose()
+        TextBrush.Dispose()
         g.Save()
         g.Dispose()
         ' Screen readers get the same text that was drawn into the image.
-        Me.AccessibleDescription = Biltong.ToString
+        Me.AccessibleDescription = CreditsText.ToString
         Return newImage
     End Function
 
