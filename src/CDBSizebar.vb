@@ -326,7 +326,7 @@ Public Class CDBSizebar
 
         Dim txt As String
         Dim WarnTxt As String
-        Dim OnDiscretepointX As Integer
+        Dim ValueTextX As Integer
         ' Each piece is drawn as three bands: the top 40% fades from BackColor into the
         ' colour, the middle is solid, and the bottom fades back out. Each later fill runs
         ' past its own band and paints over the one before. Drawing top, middle, bottom in
@@ -433,7 +433,7 @@ Public Class CDBSizebar
 
         ' Stays 0 when the label is drawn at the left. The warning placement below depends on
         ' that.
-        OnDiscretepointX = 0
+        ValueTextX = 0
         ' Label width is estimated as characters times font size in points, not measured. If
         ' the fill end is too close to the left, the label goes at x = 3. If the fill end is
         ' past the right edge, the label is right-aligned to MaxXRange. Otherwise it ends 2
@@ -442,11 +442,11 @@ Public Class CDBSizebar
             gr.DrawString(txt, varValueTextFont, OnDiscTextBrush, CSng(3), (MaxYRange - varValueTextFont.Size) / 2)
         Else
             If CInt(MaxXRange * (varOnDiscValue + varBarvalue) / (varMaxValue - varMinValue)) > MaxXRange Then
-                OnDiscretepointX = CInt(MaxXRange - txt.Length * varValueTextFont.SizeInPoints)
-                gr.DrawString(txt, varValueTextFont, OnDiscTextBrush, OnDiscretepointX, (MaxYRange - varValueTextFont.Size) / 2)
+                ValueTextX = CInt(MaxXRange - txt.Length * varValueTextFont.SizeInPoints)
+                gr.DrawString(txt, varValueTextFont, OnDiscTextBrush, ValueTextX, (MaxYRange - varValueTextFont.Size) / 2)
             Else
-                OnDiscretepointX = CInt(CInt(MaxXRange * (varOnDiscValue + varBarvalue) / (varMaxValue - varMinValue)) - txt.Length * varValueTextFont.SizeInPoints - 2)
-                gr.DrawString(txt, varValueTextFont, OnDiscTextBrush, OnDiscretepointX, (MaxYRange - varValueTextFont.Size) / 2)
+                ValueTextX = CInt(CInt(MaxXRange * (varOnDiscValue + varBarvalue) / (varMaxValue - varMinValue)) - txt.Length * varValueTextFont.SizeInPoints - 2)
+                gr.DrawString(txt, varValueTextFont, OnDiscTextBrush, ValueTextX, (MaxYRange - varValueTextFont.Size) / 2)
             End If
         End If
 
@@ -464,8 +464,8 @@ Public Class CDBSizebar
                 ' If the value label sits no further right than the warning's estimated width,
                 ' the warning goes 10 pixels to the right of the label. Otherwise it goes at x
                 ' = 3. Either way it sits two font sizes above the bottom.
-                If OnDiscretepointX <= WarnTxt.Length * varWarningTextFont.SizeInPoints Then
-                    gr.DrawString(WarnTxt, varWarningTextFont, WarningTextBrush, OnDiscretepointX + txt.Length * varValueTextFont.SizeInPoints + 10, MaxYRange - (varWarningTextFont.SizeInPoints * 2))
+                If ValueTextX <= WarnTxt.Length * varWarningTextFont.SizeInPoints Then
+                    gr.DrawString(WarnTxt, varWarningTextFont, WarningTextBrush, ValueTextX + txt.Length * varValueTextFont.SizeInPoints + 10, MaxYRange - (varWarningTextFont.SizeInPoints * 2))
                 Else
                     gr.DrawString(WarnTxt, varWarningTextFont, WarningTextBrush, 3, MaxYRange - (varWarningTextFont.SizeInPoints * 2))
                 End If
