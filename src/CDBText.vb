@@ -19,7 +19,7 @@ Public Class CDBText
     ''' Field initializers run in declaration order before the constructor body, so this line must
     ''' stay below the _Texts, _TextsFont, _TextsColor and _TextTexture fields it reads.
     ''' </summary>
-    Dim TextImage As Image = createtextimage()
+    Dim TextImage As Image = CreateTextImage()
     Dim xPos As Integer = Me.Width
     Dim Scrolling As Boolean = True
     Dim Directionswitch As Boolean = False
@@ -91,7 +91,7 @@ Public Class CDBText
         End Get
         Set(ByVal value As Image)
             _TextTexture = value
-            TextImage = createtextimage()
+            TextImage = CreateTextImage()
             Invalidate()
         End Set
     End Property
@@ -112,7 +112,7 @@ Public Class CDBText
         End Get
         Set(ByVal value As Color)
             _TextsColor = value
-            TextImage = createtextimage()
+            TextImage = CreateTextImage()
             Invalidate()
         End Set
     End Property
@@ -122,7 +122,7 @@ Public Class CDBText
         End Get
         Set(ByVal value As Font)
             _TextsFont = value
-            TextImage = createtextimage()
+            TextImage = CreateTextImage()
             Invalidate()
         End Set
     End Property
@@ -132,7 +132,7 @@ Public Class CDBText
         End Get
         Set(ByVal value As String)
             _Texts = value
-            TextImage = createtextimage()
+            TextImage = CreateTextImage()
             Invalidate()
         End Set
     End Property
@@ -271,7 +271,7 @@ Public Class CDBText
         If Height < 2 Then Height = 2
         ' A resize restarts the scroll at the right edge and rebuilds the frame at the new size.
         xPos = Me.Width
-        FGImage = createforegroundimage()
+        FGImage = CreateForeGroundImage()
 
     End Sub
 

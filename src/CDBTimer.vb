@@ -59,7 +59,7 @@ Partial Public Class CDBTimer
         End If
         ' Hours are folded into minutes, so 3725 s shows 62:05. Days are dropped, so 90000 s shows
         ' 61:00.
-        currentimage = LED.CreateLEDDisplay(string.format("{0}:{1}",(tsp.Hours * 60 + tsp.Minutes).ToString("00"), tsp.Seconds.ToString("00")))
+        CurrentImage = LED.CreateLEDDisplay(String.Format("{0}:{1}",(tsp.Hours * 60 + tsp.Minutes).ToString("00"), tsp.Seconds.ToString("00")))
 
         Invalidate()
     End Sub
@@ -188,11 +188,11 @@ Partial Public Class CDBTimer
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
         e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
         e.Graphics.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias
-        If currentimage Is Nothing Then Exit Sub
+        If CurrentImage Is Nothing Then Exit Sub
         ' The LED image sits below the label. The offset is always measured from _ElapsedText,
         ' even while the remaining label is shown.
         Dim tsz As SizeF = e.Graphics.MeasureString(_ElapsedText, _ElapsedRemainingFont)
-        e.Graphics.DrawImage(currentimage, 0, tsz.Height)
+        e.Graphics.DrawImage(CurrentImage, 0, tsz.Height)
         If ShowElapsed = True Then
             Dim SB As New SolidBrush(_ElapsedTextColor)
             e.Graphics.DrawString(_ElapsedText, _ElapsedRemainingFont, SB, 0, 0)
