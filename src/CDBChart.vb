@@ -298,7 +298,6 @@ Partial Public Class CDBChart
                 Dim x As Single = rect.Width / 3 * Math.Cos((startangle + sweepangle / 2 - 360) * Math.PI / 180)
                 Dim y As Single = rect.Height / 3 * Math.Sin((startangle + sweepangle / 2 - 360) * Math.PI / 180)
                 Dim Strwidth As Single = (Pie.PieText.Length) * _PanelFont.SizeInPoints
-                Dim Strheight As Single = _PanelFont.Height
                 ' Text width is estimated as character count times point size. Labels left of
                 ' centre are pulled further left by half that width.
                 If x < 0 Then x -= Strwidth / 2

@@ -41,21 +41,16 @@ Friend Class DBLBuffering
      ''' </summary>
      Public Function Store() As Graphics
          'get a graphics object for the canvas
-         Dim G As Graphics
-         G = Graphics.FromImage(P_Canvas)
-          Return G
+         Return Graphics.FromImage(P_Canvas)
      End Function
 
      Public Sub Paint(ByVal Where As Object)
          'create backbuffer
          Dim Back As Graphics = Where.CreateGraphics
          Back.SmoothingMode = Smoothing
-         Dim G As Graphics = Graphics.FromImage(P_Canvas)
-         G.SmoothingMode = Smoothing
          'just copy the canvas to the back buffer then Paint from back buffer to device
          Back.DrawImage(P_Canvas, 0, 0)
          Back.Dispose()
-         G.Dispose()
      End Sub
 
      ''' <summary>
